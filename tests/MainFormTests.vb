@@ -1,0 +1,31 @@
+<Collection("App")>
+Public Class MainFormTests
+
+    <Fact>
+    Public Sub StartLoadsSavedProxyAndOpensBothDialogs()
+        Dim saved = AppFixture.UserKey()
+        saved.SetValue("proxyserver", "127.0.0.1")
+        saved.SetValue("proxyport", "3128")
+        saved.SetValue("proxyuser", "user")
+        saved.SetValue("proxypwd", "secret")
+        saved.SetValue("useproxy", "yes")
+        ConnectionHelper.UseProxy = False
+
+        Using main As New MainForm
+            main.Show()
+            Assert.Equal({"127.0.0.1", "3128", "user", "secret"}, {ConnectionHelper.ProxyServer, CStr(ConnectionHelper.ProxyPort), ConnectionHelper.ProxyUser, ConnectionHelper.ProxyPassword})
+            Assert.True(ConnectionHelper.UseProxy)
+
+            Assert.Equal({"Proxy settings"}, AppFixture.Modals(AddressOf main.proxyBtn.PerformClick))
+            Assert.Equal({"PostgreSQL Bin-Verzeichnis aktualisieren"}, AppFixture.Modals(AddressOf main.postgreSQLBtn.PerformClick))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RegistryWriteIsWhatReadRegistryValueReads()
+        Using main As New MainForm
+            main.RegistryWrite("InstallDir", "/opt/ixteria")
+        End Using
+        Assert.Equal("/opt/ixteria", ConnectionHelper.ReadRegistryValue("InstallDir"))
+    End Sub
+End Class
