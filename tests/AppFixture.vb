@@ -2,14 +2,28 @@ Imports System.Reflection
 
 ' test.runsettings points the registry of the test run at /tmp/ixteria-tests: Mono keeps HKCU
 ' under $HOME/.mono/registry and HKLM under $MONO_REGISTRY_PATH. The fixture empties it first,
-' so that no test reads or leaves values in the machine's registry.
+' so that no test reads or leaves values in the machine's registry. Then it starts the web
+' stand-in, serving the folder Web, on the port of $http_proxy, Mono's default proxy.
 Public Class AppFixture
     Public Const Root As String = "/tmp/ixteria-tests"
+    Public Const Web As String = Root & "/www"
+    Public Shared ReadOnly Port As Integer = New Uri(Environment.GetEnvironmentVariable("http_proxy")).Port
 
     Public Sub New()
         Assert.Equal(Root, Environment.GetEnvironmentVariable("HOME"))
         If Directory.Exists(Root) Then Directory.Delete(Root, True)
-        Directory.CreateDirectory(Root)
+        Directory.CreateDirectory(Web)
+
+        Call New Threading.Thread(Sub() WebStub.Main({Web, Port.ToString()})) With {.IsBackground = True}.Start()
+        For attempt As Integer = 1 To 100
+            Try
+                Using New Net.Sockets.TcpClient("127.0.0.1", Port)
+                End Using
+                Exit For
+            Catch ex As Net.Sockets.SocketException
+                Threading.Thread.Sleep(100)
+            End Try
+        Next
     End Sub
 
     ' The program's subkey under HKCU, where the proxy dialog keeps its values.
