@@ -61,15 +61,14 @@ Public Module WebStub
 
             ' The path of "GET http://host/path" (a proxy's request) or of "GET /path".
             Dim file As String = Path.Combine(folder, New Uri(New Uri("http://host/"), request(1)).AbsolutePath.TrimStart("/"c))
-            Dim body() As Byte = {}
-            Dim status As String = "404 Not Found"
-            If IO.File.Exists(file) Then
-                body = IO.File.ReadAllBytes(file)
-                status = "200 OK"
+            Dim found As Boolean = IO.File.Exists(file)
+            Write(stream, "HTTP/1.1 " & If(found, "200 OK", "404 Not Found") & vbCrLf & "Content-Type: text/html; charset=utf-8" & vbCrLf &
+                  "Content-Length: " & If(found, New FileInfo(file).Length, 0) & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
+            If found Then
+                Using body As FileStream = IO.File.OpenRead(file)
+                    body.CopyTo(stream)
+                End Using
             End If
-            Write(stream, "HTTP/1.1 " & status & vbCrLf & "Content-Type: text/html; charset=utf-8" & vbCrLf &
-                  "Content-Length: " & body.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
-            stream.Write(body, 0, body.Length)
             stream.Flush()
         Catch ex As Exception
             Console.WriteLine("WebStub: " & ex.Message)
