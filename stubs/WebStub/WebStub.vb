@@ -3,8 +3,8 @@
 ' button) and for the user's HTTP proxy, so that no request leaves this machine. It listens on
 ' 127.0.0.1:PORT as a proxy: plain requests and CONNECT tunnels, whatever host they name, are
 ' answered with the files of FOLDER; in a tunnel it is the HTTPS server, with a certificate that it
-' makes at its first start (openssl, subjectAltName for those host names) and trusts for Mono
-' (cert-sync --user).
+' makes at its first start in ~/.config/webstub (openssl, subjectAltName for those host names)
+' and trusts for Mono (cert-sync --user).
 ' Usage: mono WebStub.exe FOLDER PORT
 Imports System.IO
 Imports System.Net
@@ -32,7 +32,10 @@ Public Module WebStub
     End Sub
 
     Private Function MakeCertificate() As X509Certificate2
-        Dim directory As String = AppDomain.CurrentDomain.BaseDirectory
+        ' One certificate for the user: cert-sync keeps only the certificate it was last given for a
+        ' name, so every start trusts the same one.
+        Dim directory As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "webstub")
+        IO.Directory.CreateDirectory(directory)
         If Not File.Exists(Path.Combine(directory, "webstub.pfx")) Then
             Run(directory, "openssl", "req -x509 -newkey rsa:2048 -nodes -days 3650 -subj /CN=updates.example -addext subjectAltName=DNS:updates.example,DNS:mobileservices.ixteria.at -keyout webstub.key -out webstub.pem")
             Run(directory, "openssl", "pkcs12 -export -certpbe PBE-SHA1-3DES -keypbe PBE-SHA1-3DES -macalg sha1 -passout pass: -inkey webstub.key -in webstub.pem -out webstub.pfx")
