@@ -8,6 +8,7 @@ Public Class PostgreSQLTests
     ' An archive at archivePath that holds entryName with the text "neu".
     Private Shared Sub MakeArchive(archivePath As String, entryName As String)
         Directory.CreateDirectory(Path.GetDirectoryName(archivePath))
+        File.Delete(archivePath)
         Using archive = ZipFile.Open(archivePath, ZipArchiveMode.Create)
             Using writer As New StreamWriter(archive.CreateEntry(entryName).Open())
                 writer.Write("neu")
