@@ -31,6 +31,14 @@ Public Class AppFixture
         Return Registry.CurrentUser.CreateSubKey("SOFTWARE\IXTERIA")
     End Function
 
+    ' Saves values as the proxy dialog does: proxyserver, proxyport, proxyuser, proxypwd, useproxy.
+    Public Shared Sub SaveProxy(ParamArray values() As String)
+        Dim names() As String = {"proxyserver", "proxyport", "proxyuser", "proxypwd", "useproxy"}
+        For i As Integer = 0 To values.Length - 1
+            UserKey().SetValue(names(i), values(i))
+        Next
+    End Sub
+
     ' Clicks a control as the user does (a check box toggles, then raises Click).
     Public Shared Sub Click(control As Control)
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {EventArgs.Empty})

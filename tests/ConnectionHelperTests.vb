@@ -3,9 +3,7 @@ Public Class ConnectionHelperTests
 
     <Fact>
     Public Sub LoadProxySettingsRules()
-        Dim saved = AppFixture.UserKey()
-        saved.SetValue("proxyport", "acht")
-        saved.SetValue("useproxy", "ja")
+        AppFixture.SaveProxy("proxy.local", "acht", "anna", "pw", "ja")
         ConnectionHelper.UseProxy = True
 
         ConnectionHelper.LoadProxySettings()

@@ -3,12 +3,7 @@ Public Class MainFormTests
 
     <Fact>
     Public Sub StartLoadsSavedProxyAndOpensBothDialogs()
-        Dim saved = AppFixture.UserKey()
-        saved.SetValue("proxyserver", "127.0.0.1")
-        saved.SetValue("proxyport", "3128")
-        saved.SetValue("proxyuser", "user")
-        saved.SetValue("proxypwd", "secret")
-        saved.SetValue("useproxy", "yes")
+        AppFixture.SaveProxy("127.0.0.1", "3128", "user", "secret", "yes")
         ConnectionHelper.UseProxy = False
 
         Using main As New MainForm

@@ -3,12 +3,7 @@ Public Class ProxyTests
 
     <Fact>
     Public Sub SavedValuesShowWhenOpened()
-        Dim saved = AppFixture.UserKey()
-        saved.SetValue("proxyserver", "proxy.local")
-        saved.SetValue("proxyport", "8080")
-        saved.SetValue("proxyuser", "anna")
-        saved.SetValue("proxypwd", "pw")
-        saved.SetValue("useproxy", "yes")
+        AppFixture.SaveProxy("proxy.local", "8080", "anna", "pw", "yes")
 
         Using dialog As New Setup.proxy
             dialog.Show()
