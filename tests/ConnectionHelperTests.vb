@@ -56,6 +56,12 @@ Public Class ConnectionHelperTests
         Try
             AppFixture.Modals(Sub() online = ConnectionHelper.CheckOnline())
             Assert.True(online)
+
+            ' An unreachable proxy ends the check offline after the attempts of one download.
+            ConnectionHelper.ProxyPort = 9
+            ConnectionHelper.OnlineChecked = False
+            Assert.Equal(12, AppFixture.Modals(Sub() online = ConnectionHelper.CheckOnline()).Count)
+            Assert.False(online)
         Finally
             Net.WebRequest.DefaultWebProxy = defaultProxy
             ConnectionHelper.UseProxy = False

@@ -131,7 +131,7 @@ Module ConnectionHelper
     ''' roughly 60 s. Returns Nothing when all attempts fail. If reading fails after a response
     ''' arrives, the lines collected so far are returned.
     ''' </summary>
-    Public Function DownloadLines(ByVal url As String) As List(Of String)
+    Public Function DownloadLines(ByVal url As String, Optional ByVal showMessages As Boolean = True) As List(Of String)
         Dim lines As New List(Of String)
         Dim timeout As Integer = 4000
         Dim response As HttpWebResponse = Nothing
@@ -160,14 +160,14 @@ Module ConnectionHelper
                     response = request.GetResponse()
                 Catch ex As Exception
                     Debug.Print(Err().Description)
-                    ' Every failed attempt shows a message box, so the user may see up to 11
-                    ' prompts.
-                    MsgBox(Err().Description)
+                    ' Unless showMessages is False, every failed attempt shows a message box, so
+                    ' the user may see up to 11 prompts.
+                    If showMessages Then MsgBox(Err().Description)
                     Beep()
                 End Try
                 attempts = attempts + 1
                 If attempts > 10 Then
-                    MsgBox("Webserver IXTERIA Mobileservices aus nicht erreichbar: " & Mid(url, 1, 20))
+                    If showMessages Then MsgBox("Webserver IXTERIA Mobileservices aus nicht erreichbar: " & Mid(url, 1, 20))
                     Return Nothing
                 End If
             Loop
@@ -205,7 +205,7 @@ Module ConnectionHelper
             response.Close()
             Debug.Print("erfolg")
         Catch ex As Exception
-            MsgBox(Err().Description, , "Funktion GetPHP meldet:")
+            If showMessages Then MsgBox(Err().Description, , "Funktion GetPHP meldet:")
         End Try
         Return lines
     End Function
@@ -220,9 +220,9 @@ Module ConnectionHelper
             Dim attempts As Integer = 0
             Do While attempts < 20
                 Try
-                    ' If DownloadLines returns Nothing, reading Count throws. The Catch then
-                    ' counts that as a failed attempt.
-                    Dim result As List(Of String) = DownloadLines(url)
+                    ' If DownloadLines returns Nothing, reading Count throws. DownloadLines has
+                    ' already made its attempts, so the Catch then ends the check offline.
+                    Dim result As List(Of String) = DownloadLines(url, showMessages)
                     OnlineChecked = True
                     If result.Count > 0 Then
                         For Each entry In result
@@ -242,7 +242,7 @@ Module ConnectionHelper
                     IsOnline = False
                     Debug.Print(Err().Description)
 
-                    attempts = attempts + 1
+                    Exit Do
 
                 End Try
                 Thread.Sleep(500)
