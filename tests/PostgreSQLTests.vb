@@ -4,6 +4,7 @@ Imports System.IO.Compression
 Public Class PostgreSQLTests
     Private Const Success As String = "PostgreSQL Binverzeichnis wurde erfolgreich aktualisiert."
     Private ReadOnly installDir As String = Path.Combine(AppFixture.Root, "ixteria")
+    Private archiveLeft As Boolean
 
     ' An archive at archivePath that holds entryName with the text "neu".
     Private Shared Sub MakeArchive(archivePath As String, entryName As String)
@@ -32,6 +33,7 @@ Public Class PostgreSQLTests
             Try
                 Return AppFixture.Modals(AddressOf dialog.installPostgreSQLBtn.PerformClick)
             Finally
+                archiveLeft = File.Exists(Path.GetTempPath() & "postgresBin" & version & ".zip")
                 File.Delete(Path.GetTempPath() & "postgresBin" & version & ".zip")
                 If Directory.Exists(Path.GetTempPath() & "postgreSQL" & version) Then Directory.Delete(Path.GetTempPath() & "postgreSQL" & version, True)
             End Try
@@ -45,6 +47,11 @@ Public Class PostgreSQLTests
     <Fact>
     Public Sub UpdateDownloadsThroughTheStandIn()
         File.Delete(Path.GetTempPath() & "postgresBin15.zip")
+        File.Delete(Path.Combine(AppFixture.Web, "downloads", "postgresql-15.zip"))
+        Assert.StartsWith("Download fehlgeschlagen:", Update("15").Single())
+        Assert.False(archiveLeft)
+        Assert.Equal("alt", InstalledPsql("bin64"))
+
         MakeArchive(Path.Combine(AppFixture.Web, "downloads", "postgresql-15.zip"), "postgresql-15/bin/psql")
 
         Assert.Equal({Success}, Update("15"))

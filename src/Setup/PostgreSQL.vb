@@ -63,20 +63,26 @@ Public Class PostgreSQL
                         AddHandler client.DownloadProgressChanged, AddressOf DownloadProgressChanged
 
                         ' Download the file
-                        client.DownloadFileAsync(New Uri(downloadLink), temppostgresDir)
+                        Dim download = client.DownloadFileTaskAsync(New Uri(downloadLink), temppostgresDir)
 
                         ' Wait for the download to complete
-                        While client.IsBusy
+                        While Not download.IsCompleted
                             Windows.Forms.Application.DoEvents()
                         End While
 
                         ' Remove the event handler for the DownloadProgressChanged event
                         RemoveHandler client.DownloadProgressChanged, AddressOf DownloadProgressChanged
 
+                        ' A failed download throws here, and one that broke off ends short
+                        download.GetAwaiter().GetResult()
+                        If New FileInfo(temppostgresDir).Length < CLng(client.ResponseHeaders("Content-Length")) Then Throw New IOException("Verbindung unterbrochen.")
+
                     End Using
 
                 Catch ex As Exception
-                    MsgBox(String.Format("Download fehlgeschlagen:{0}", ex.Message), MsgBoxStyle.Critical, "Error")
+                    ' Keep no broken archive for the next run
+                    File.Delete(temppostgresDir)
+                    Throw New Exception(String.Format("Download fehlgeschlagen:{0}", ex.Message))
                 End Try
 
             Else
