@@ -11,6 +11,17 @@ Public Class ProxyTests
             Assert.Equal({"proxy.local", "8080", "anna", "pw"}, {dialog.tb_proxyserver.Text, dialog.tb_proxyport.Text, dialog.tb_proxyuser.Text, dialog.tb_proxypwd.Text})
             Assert.True(dialog.CheckBox1.Checked)
         End Using
+
+        ' A port saved empty is no error, and the other values still load.
+        AppFixture.SaveProxy("proxy.local", "", "anna", "pw")
+        Try
+            Using dialog As New Setup.proxy
+                Assert.Empty(AppFixture.Modals(AddressOf dialog.Show))
+                Assert.Equal({"anna", "pw"}, {dialog.tb_proxyuser.Text, dialog.tb_proxypwd.Text})
+            End Using
+        Finally
+            AppFixture.UserKey().DeleteValue("proxyport")
+        End Try
     End Sub
 
     <Fact>
@@ -49,6 +60,7 @@ Public Class ProxyTests
             dialog.tb_proxypwd.Text = "pw"
             AppFixture.Click(dialog.CheckBox1)
             Assert.True(ConnectionHelper.UseProxy)
+            Assert.True(dialog.Button1.Enabled)
             Assert.Equal("yes", AppFixture.UserKey().GetValue("useproxy"))
 
             AppFixture.Click(dialog.CheckBox1)

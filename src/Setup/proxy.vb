@@ -37,7 +37,7 @@ Public Class proxy
             tb_proxyserver.Text = key_HKEY_CURRENT_USER_SOFTWARE.GetValue("proxyserver")
             ConnectionHelper.ProxyServer = key_HKEY_CURRENT_USER_SOFTWARE.GetValue("proxyserver")
             tb_proxyport.Text = key_HKEY_CURRENT_USER_SOFTWARE.GetValue("proxyport")
-            ConnectionHelper.ProxyPort = key_HKEY_CURRENT_USER_SOFTWARE.GetValue("proxyport")
+            Int32.TryParse(key_HKEY_CURRENT_USER_SOFTWARE.GetValue("proxyport"), ConnectionHelper.ProxyPort)
             tb_proxyuser.Text = key_HKEY_CURRENT_USER_SOFTWARE.GetValue("proxyuser")
             ConnectionHelper.ProxyUser = key_HKEY_CURRENT_USER_SOFTWARE.GetValue("proxyuser")
             tb_proxypwd.Text = key_HKEY_CURRENT_USER_SOFTWARE.GetValue("proxypwd")
@@ -62,6 +62,7 @@ Public Class proxy
                 'set new proxy value
                 key_HKEY_CURRENT_USER_SOFTWARE.SetValue("useproxy", ("yes"))
                 ConnectionHelper.UseProxy = True
+                Button1.Enabled = True
             Else
                 MsgBox("Please, fill in values!")
                 CheckBox1.Checked = False
@@ -115,7 +116,7 @@ Public Class proxy
         key_HKEY_CURRENT_USER_SOFTWARE = Registry.CurrentUser.OpenSubKey("SOFTWARE\IXTERIA", True)
 
         ConnectionHelper.ProxyServer = key_HKEY_CURRENT_USER_SOFTWARE.GetValue("proxyserver")
-        ConnectionHelper.ProxyPort = key_HKEY_CURRENT_USER_SOFTWARE.GetValue("proxyport")
+        Int32.TryParse(key_HKEY_CURRENT_USER_SOFTWARE.GetValue("proxyport"), ConnectionHelper.ProxyPort)
         ConnectionHelper.ProxyUser = key_HKEY_CURRENT_USER_SOFTWARE.GetValue("proxyuser")
         ConnectionHelper.ProxyPassword = key_HKEY_CURRENT_USER_SOFTWARE.GetValue("proxypwd")
         req = WebRequest.Create(strUrl)
