@@ -146,15 +146,13 @@ Module ConnectionHelper
                     ServicePointManager.Expect100Continue = True
                     ServicePointManager.CheckCertificateRevocationList = False
                     request = WebRequest.Create(url)
-                    request.Timeout = 4000
+                    request.Timeout = timeout
                     request.UseDefaultCredentials = True
                     If UseProxy = True Then
                         Dim myCreds As New NetworkCredential(ProxyUser, ProxyPassword)
-                        Dim myProxy As New WebProxy(ProxyServer, Int32.Parse(ProxyPort))
+                        Dim myProxy As New WebProxy(ProxyServer, ProxyPort)
                         myProxy.Credentials = myCreds
                         request.Proxy = myProxy
-                    Else
-                        Dim myCreds As New NetworkCredential()
                     End If
                     Thread.Sleep(1500)
                     response = request.GetResponse()
@@ -178,24 +176,14 @@ Module ConnectionHelper
             Dim textEncoding As System.Text.Encoding = System.Text.Encoding.GetEncoding(charSet)
             Dim reader As StreamReader = New StreamReader(response.GetResponseStream(), textEncoding)
             line = ""
-            Dim lineCount As Integer = 0
             Dim parts() As String = Nothing
             Do While Not line Is Nothing
-                lineCount = lineCount + 1
-
                 line = reader.ReadLine()
                 If Not line Is Nothing Then
                     ' Splits on "<br>" so HTML line breaks become separate entries. Empty parts
                     ' are kept.
                     parts = line.Split(New String() {"<br>"}, StringSplitOptions.None)
                     For Each part In parts
-                        Try
-                            Dim clsUTF8 As New System.Text.UTF8Encoding(True)
-                            Dim by As Byte() = clsUTF8.GetBytes(part)
-
-                        Catch ex As Exception
-                            Debug.Print("Kann keine Encode schreiben")
-                        End Try
                         If Not IsNothing(part) Then lines.Add(part)
                     Next
                 End If
