@@ -100,9 +100,6 @@ Public Class proxy
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
         Dim objResponse As HttpWebResponse = Nothing
 
-        Dim cvideos As New List(Of String)
-        Dim datalenghtbuffer As Integer = 2000
-
         Dim pw As NetworkCredential
         Dim objproxy As WebProxy
 
@@ -124,7 +121,7 @@ Public Class proxy
 
         'new
         pw = New NetworkCredential(ConnectionHelper.ProxyUser, ConnectionHelper.ProxyPassword)
-        objproxy = New WebProxy(ConnectionHelper.ProxyServer, Integer.Parse(ConnectionHelper.ProxyPort))
+        objproxy = New WebProxy(ConnectionHelper.ProxyServer, ConnectionHelper.ProxyPort)
         objproxy.Credentials = pw
         req.Proxy = objproxy
         'end new
