@@ -49,9 +49,9 @@ Public Class PostgreSQL
             End If
 
 
-            Dim temppostgresDir = Path.GetTempPath() + String.Format("postgresBin{0}.zip", postgresVersion)
+            Dim tempPostgresZip = Path.GetTempPath() + String.Format("postgresBin{0}.zip", postgresVersion)
 
-            If (File.Exists(temppostgresDir) = False) Then
+            If (File.Exists(tempPostgresZip) = False) Then
                 statusLabel.Text = "Wird heruntergeladen:"
 
                 Try
@@ -63,7 +63,7 @@ Public Class PostgreSQL
                         AddHandler client.DownloadProgressChanged, AddressOf DownloadProgressChanged
 
                         ' Download the file
-                        Dim download = client.DownloadFileTaskAsync(New Uri(downloadLink), temppostgresDir)
+                        Dim download = client.DownloadFileTaskAsync(New Uri(downloadLink), tempPostgresZip)
 
                         ' Wait for the download to complete
                         While Not download.IsCompleted
@@ -75,13 +75,13 @@ Public Class PostgreSQL
 
                         ' A failed download throws here, and one that broke off ends short
                         download.GetAwaiter().GetResult()
-                        If New FileInfo(temppostgresDir).Length < CLng(client.ResponseHeaders("Content-Length")) Then Throw New IOException("Verbindung unterbrochen.")
+                        If New FileInfo(tempPostgresZip).Length < CLng(client.ResponseHeaders("Content-Length")) Then Throw New IOException("Verbindung unterbrochen.")
 
                     End Using
 
                 Catch ex As Exception
                     ' Keep no broken archive for the next run
-                    File.Delete(temppostgresDir)
+                    File.Delete(tempPostgresZip)
                     Throw New Exception(String.Format("Download fehlgeschlagen:{0}", ex.Message))
                 End Try
 
@@ -103,7 +103,7 @@ Public Class PostgreSQL
             If Directory.Exists(extractFolder) Then
                 Directory.Delete(extractFolder, True)
             End If
-            ZipFile.ExtractToDirectory(temppostgresDir, extractFolder)
+            ZipFile.ExtractToDirectory(tempPostgresZip, extractFolder)
 
             statusLabel.Text = "Wird kopiert..."
             Me.Refresh()
