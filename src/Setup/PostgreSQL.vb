@@ -41,7 +41,7 @@ Public Class PostgreSQL
                 FBD.ShowDialog()
 
                 If Not FBD.SelectedPath = Nothing Then
-                    installDir = FBD.SelectedPath.ToString()
+                    installDir = FBD.SelectedPath
                     My.Forms.MainForm.RegistryWrite("InstallDir", installDir)
                 Else
                     Throw New Exception("IXTERIA-Installationsordner nicht gefunden.")
